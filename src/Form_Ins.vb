@@ -25,7 +25,7 @@ Partial Public Class Form_Ins
     End Sub
 
     Public Sub New(swApp As SolidWorks.Interop.sldworks.SldWorks,
-                   QRCodeText As String, CodeSize As Double,
+                   QRCodeText As String, BMPFile As String, CodeSize As Double,
                    SheetScale As Double, swAddin As SwAddin, Separater As Integer, ModelSelectIndex As Integer)
 
         ' この呼び出しは、Windows フォーム デザイナで必要です。
@@ -80,32 +80,32 @@ Partial Public Class Form_Ins
     ''' Each notification below closes the window when the document is destroyed, closed, opened,
     ''' created or saved.
     ''' </summary>
-    Private Function Fc_DestroyNotify(ByVal DestroyType As Integer) As Integer
+    Private Function Fc_DestroyNotify(ByVal DestroyType As Integer) As Integer Handles swDrawDoc.DestroyNotify2
         '/*//050807
 
         Close()
 
     End Function
-    Private Function Adoc_FileCloseNotify() As Integer
+    Private Function Adoc_FileCloseNotify() As Integer Handles swAppEvents.FileCloseNotify
         '閉じる
         Close()
     End Function
 
-    Private Function Fo_FileOpenPreNotify(ByVal Filename As String) As Integer
+    Private Function Fo_FileOpenPreNotify(ByVal Filename As String) As Integer Handles swAppEvents.FileOpenPreNotify
         '閉じる
         Close()
     End Function
 
-    Private Function Fn_FileNewPreNotify(DocType As Integer, Templatename As String) As Integer
+    Private Function Fn_FileNewPreNotify(DocType As Integer, Templatename As String) As Integer Handles swAppEvents.FileNewPreNotify
         '閉じる
         Close()
     End Function
 
-    Private Function Fs_FileSaveAsNotify2(ByVal Filename As String) As Integer
+    Private Function Fs_FileSaveAsNotify2(ByVal Filename As String) As Integer Handles swDrawDoc.FileSaveAsNotify2
         Close()
     End Function
 
-    Private Function Fs_FileSaveNotify(ByVal Filename As String) As Integer
+    Private Function Fs_FileSaveNotify(ByVal Filename As String) As Integer Handles swDrawDoc.FileSaveNotify
         Close()
     End Function
 
@@ -113,5 +113,45 @@ Partial Public Class Form_Ins
         Call AttachSWEvents()
 
     End Sub
+
+    'イベント
+    Private WithEvents swAppEvents As SolidWorks.Interop.sldworks.SldWorks
+    Private WithEvents swDrawDoc As SolidWorks.Interop.sldworks.DrawingDoc
+
+    ''' <summary>
+    ''' Assigning the WithEvents fields attaches the notifications above; the mouse is attached when
+    ''' Load sets msMouse.
+    ''' </summary>
+    Private Sub AttachSWEvents()
+        swAppEvents = swApp
+        swDrawDoc = swApp.ActiveDoc
+    End Sub
+
+    Private Sub Form_Ins_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        swAppEvents = Nothing
+        swDrawDoc = Nothing
+        msMouse = Nothing
+        swAddin.frmObj1 = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' X and Y are the clicked point on the sheet in metres. The picture's lower-left corner is set
+    ''' there, and its width is CodeSize millimetres on the printed sheet of scale SheetScale.
+    ''' </summary>
+    Private Function msMouse_MouseSelectNotify(ByVal Ix As Integer, ByVal Iy As Integer, ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Integer Handles msMouse.MouseSelectNotify
+        ''1クリックで1つの画像
+        ClickNum = ClickNum + 1
+        If ClickNum > 1 Then Return 0
+
+        Dim swModel As SolidWorks.Interop.sldworks.ModelDoc2 = swApp.ActiveDoc
+        Dim swPicture As SolidWorks.Interop.sldworks.SketchPicture = swModel.SketchManager.InsertSketchPicture(BMPFile)
+        Dim PictureSize As Double = CodeSize / 1000 / SheetScale
+
+        swPicture.SetOrigin(X, Y)
+        swPicture.SetSize(PictureSize, PictureSize, True)
+
+        Close()
+        Return 0
+    End Function
 
 End Class
