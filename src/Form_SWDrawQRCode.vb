@@ -412,11 +412,11 @@ Public Class Form_SWDrawQRCode
         SetForm.ShowDialog()
 
         Try
+            ''値が空ならば処理を中断　キャンセル時はそれまでのプロパティ名設定のまま
+            If SetForm.Settings Is Nothing Then Exit Sub
+
             ''プロパティ名設定クラスを取得
             PropNameSetting = SetForm.Settings
-
-            ''値が空ならば処理を中断
-            If PropNameSetting Is Nothing Then Exit Sub
 
             'プロパティ名を取得
             ''アクティブドキュメントを取得
@@ -652,7 +652,7 @@ Public Class Form_SWDrawQRCode
             ModelSelectIndex = ListB_3DModel.SelectedIndex
             If ModelSelectIndex < 0 Then ModelSelectIndex = 0
             ''次のフォームへ
-            Dim sub_SWDrawQRCode As New Form_Ins(swApp, strTextQR, Kaizoudo, d_qrScale, Me.swAddinObj, saveData.Separater, ModelSelectIndex)
+            Dim sub_SWDrawQRCode As New Form_Ins(swApp, strTextQR, tempFile, Kaizoudo, d_qrScale, Me.swAddinObj, saveData.Separater, ModelSelectIndex)
             sub_SWDrawQRCode.TopMost = True
 
             'Form_Insオブジェクトにパスを伝える
@@ -675,7 +675,7 @@ Public Class Form_SWDrawQRCode
                 ' FinalReleaseComObject frees the runtime wrapper for every holder of it in this
                 ' AppDomain, so no other reference to the same document wrapper is usable
                 ' afterwards.
-                Marshal.FinalReleaseComObject(swModel)
+                If Marshal.IsComObject(swModel) Then Marshal.FinalReleaseComObject(swModel)
                 swModel = Nothing
             End If
 
@@ -735,7 +735,14 @@ Public Class Form_SWDrawQRCode
                 ' A single empty row gives "" here. With more rows, a known separator makes the
                 ' text non-empty.
                 If QRText = "" Then
+                    ' The message box repaints the panel while it is open and as it closes, so
+                    ' those paints only skip, instead of opening the message again.
+                    Static Reporting As Boolean
+                    If Reporting Then Exit Sub
+                    Reporting = True
                     MessageBox.Show("設定プロパティ名が1つでその値が空のため、QRコードは表示できません。", "図面QRコード作成")
+                    Panel2.Update()
+                    Reporting = False
                     Exit Sub
                 End If
 
@@ -899,8 +906,9 @@ Public Class Form_SWDrawQRCode
         ''アクティブドキュメントを取得
         Dim swModel As ModelDoc2 = swApp.ActiveDoc
 
-        ' InsetListBox_3D above reset the list to its first item, but ModelSelectIndex still holds
-        ' the value read before that reset.
+        ' InsetListBox_3D above reset the list to its first item, which is the first entry of
+        ' ModelNames, so the values are read for that entry.
+        ModelSelectIndex = 0
         PropVals = GetPropName_Value(SettingData, PropNameSetting,
                                              swApp, swModel,
                                              ModelNames, ConfigNames, ModelDocs_3D, ModelSelectIndex, IsNotPropertySetting)

@@ -384,8 +384,12 @@ Module Module_SWDrawQRCode
         'FileInfoオブジェクトを作成
         File1 = New System.IO.FileInfo(targetFile)
 
-        'ACLを取得
-        fs = File1.GetAccessControl()
+        'ACLを取得　ACLの無いプラットフォームではそのまま
+        Try
+            fs = File1.GetAccessControl()
+        Catch ex As PlatformNotSupportedException
+            Exit Sub
+        End Try
 
         'FileSystemAccessRuleオブジェクトを作成
         'すべてのユーザーにフルコントロールの権限を与える
