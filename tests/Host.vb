@@ -35,21 +35,25 @@ Module Host
             End If
         End SyncLock
         Dim Failure As Exception = Nothing
-        Using Done As New Threading.ManualResetEventSlim
-            Work.Add(Sub()
-                         Try
-                             Body()
-                         Catch ex As Exception
-                             Failure = ex
-                         End Try
+        Dim Done As New Threading.ManualResetEventSlim
+        Work.Add(Sub()
+                     Try
+                         Body()
+                     Catch ex As Exception
+                         Failure = ex
+                     End Try
+                     Try
                          For Each Open As Form In Application.OpenForms.Cast(Of Form).ToList()
                              Open.Dispose()
                          Next
                          Pump()
+                     Catch ex As Exception
+                         Failure = If(Failure, ex)
+                     Finally
                          Done.Set()
-                     End Sub)
-            Done.Wait()
-        End Using
+                     End Try
+                 End Sub)
+        If Not Done.Wait(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("The test's forms did not finish within a minute.")
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
