@@ -6,7 +6,7 @@ Imports SolidWorks.Interop.swconst
 ''' <summary>
 ''' Plays the host's and the user's part around the add-in's forms: opens drawings in the host's
 ''' stand-in, writes the settings files beside the add-in, pumps the message loop and answers the
-''' dialogs and message boxes that open, from a WinForms timer.
+''' dialogs and message boxes that open, from a watch thread.
 ''' </summary>
 Module Host
 
