@@ -18,6 +18,8 @@ Module Host
     Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
     Private UiThread As Threading.Thread
 
+    Private Declare Function XOpenDisplay Lib "libX11" (Name As IntPtr) As IntPtr
+
     ''' <summary>
     ''' Runs a test's body on the one thread that owns every form, as the host's own thread would,
     ''' and closes what it left open.
@@ -25,6 +27,12 @@ Module Host
     Sub OnUiThread(Body As Action)
         SyncLock Work
             If UiThread Is Nothing Then
+                ' Xvfb resets when its last client leaves and refuses connections meanwhile; a
+                ' connection held from the start keeps it up for the forms' own.
+                For Attempt As Integer = 1 To 50
+                    If XOpenDisplay(IntPtr.Zero) <> IntPtr.Zero Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
                 UiThread = New Threading.Thread(Sub()
                                                     For Each Item As Action In Work.GetConsumingEnumerable()
                                                         Item()
