@@ -115,10 +115,6 @@ Module Host
         Return Dialog.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value) & "=" & CStr(r.Cells(1).Value)).ToArray()
     End Function
 
-    Function OpenForms(Of T As Form)() As T()
-        Return Application.OpenForms.OfType(Of T).ToArray()
-    End Function
-
     ''' <summary>
     ''' Runs Act once on each form of the named type that opens while the watch runs; dispose it to
     ''' stop. The watch runs on its own thread and posts Act to the form's message queue, so that
