@@ -215,30 +215,33 @@ Module Module_SWDrawQRCode
 
             lineStr = ""
 
-            Do While lineStr IsNot Nothing
+            Try
+                Do While lineStr IsNot Nothing
 
-                lineStr = objCsv.ReadLine()
-                If lineStr Is Nothing = True Then
-                    Exit Do
-                End If
-                ' Only the text between the first and second "=" is kept, so "PropertyName=a=b"
-                ' yields "a".
-                lines = Split(lineStr, "=")
-                ' The key is matched case-insensitively but not trimmed, so leading spaces stop a
-                ' match.
-                key = lines(0).ToLower
-                If key = "propertyname" Then
-                    ' Entries with an empty value are skipped. Duplicates are kept, in file order.
-                    If lines(1) <> "" Then
-                        s_num = s_num + 1
-                        ReDim Preserve PropNames(s_num)
-                        PropNames(s_num) = lines(1)
+                    lineStr = objCsv.ReadLine()
+                    If lineStr Is Nothing = True Then
+                        Exit Do
                     End If
-                End If
+                    ' Only the text between the first and second "=" is kept, so "PropertyName=a=b"
+                    ' yields "a".
+                    lines = Split(lineStr, "=")
+                    ' The key is matched case-insensitively but not trimmed, so leading spaces stop a
+                    ' match.
+                    key = lines(0).ToLower
+                    If key = "propertyname" Then
+                        ' Entries with no "=" or an empty value are skipped. Duplicates are kept, in file
+                        ' order.
+                        If lines.Length > 1 AndAlso lines(1) <> "" Then
+                            s_num = s_num + 1
+                            ReDim Preserve PropNames(s_num)
+                            PropNames(s_num) = lines(1)
+                        End If
+                    End If
 
-            Loop
-
-            objCsv.Close()
+                Loop
+            Finally
+                objCsv.Close()
+            End Try
 
             Setting.PropNames = PropNames
 
