@@ -440,9 +440,19 @@ Public Class Form_SWDrawQRCode
 
             ''プロパティ値取得
             Try
-                ' Values are read for index 0, whatever the list selection is.
+                ' Values are read for the model selected in the list: the configuration list's index
+                ' is the ModelNames index, and a custom list's file name is the first ModelNames entry
+                ' with that name.
+                Dim ModelIdx As Integer = 0
+                If SettingData.PropertySource = 1 AndAlso ListB_3DModel.SelectedIndex > 0 Then
+                    If SettingData.PropertyType = 1 Then
+                        ModelIdx = ListB_3DModel.SelectedIndex
+                    Else
+                        ModelIdx = Array.FindIndex(ModelNames, Function(n) System.IO.Path.GetFileName(n) = CStr(ListB_3DModel.SelectedItem))
+                    End If
+                End If
                 PropVals = GetPropName_Value(SettingData, PropNameSetting,
-                                             swApp, swModel, ModelNames, ConfigNames, ModelDocs_3D, 0, IsNotPropertySetting)
+                                             swApp, swModel, ModelNames, ConfigNames, ModelDocs_3D, ModelIdx, IsNotPropertySetting)
                 ''プロパティ値の設定が無い場合
                 If IsNotPropertySetting Then Exit Sub
             Catch ex As Exception
@@ -669,6 +679,7 @@ Public Class Form_SWDrawQRCode
             Me.Close()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, MsgHead)
 
         Finally
             If Not swModel Is Nothing Then
@@ -996,7 +1007,8 @@ Public Class Form_SWDrawQRCode
                 RB_Config.Enabled = True
                 RB_CustumInfo.Enabled = True
                 SettingData.PropertySource = 1
-                ' The 3D source always starts from the first model, index 0.
+                ' The 3D source always starts from the first model, index 0, and the list shows it.
+                If ListB_3DModel.Items.Count > 0 Then ListB_3DModel.SelectedIndex = 0
                 PropVals = GetPropName_Value(SettingData, PropNameSetting, swApp, swModel,
                                              ModelNames, ConfigNames, ModelDocs_3D, 0, IsNotPropertySetting)
                 If IsNotPropertySetting Then Exit Sub

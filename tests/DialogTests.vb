@@ -53,6 +53,13 @@ Public Class DialogTests
                 Dialog.RB_Draw.PerformClick()
                 Assert.False(Dialog.ListB_3DModel.Enabled)
                 Assert.Equal({"品名=", "長さ="}, Grid(Dialog))
+
+                ' Back on the model source, the list shows the model whose values the grid holds.
+                Dialog.RB_3D.PerformClick()
+                Dialog.ListB_3DModel.SelectedIndex = 1
+                Dialog.RB_Draw.PerformClick()
+                Dialog.RB_3D.PerformClick()
+                Assert.Equal({"Bracket.SLDPRT", "品名=ブラケット", "長さ="}, {CStr(Dialog.ListB_3DModel.SelectedItem)}.Concat(Grid(Dialog)))
                 Dialog.Close()
             End Sub)
     End Sub

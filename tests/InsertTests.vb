@@ -66,6 +66,21 @@ Public Class InsertTests
                     Assert.False(Dialog.IsDisposed)
                     Dialog.Close()
                 Next
+
+                ' By the insert, the host's active document is a model, not the drawing.
+                SetNames("図番")
+                Dim swApp = OpenDrawing()
+                Dim Model As New ModelDoc2
+                Dim Failures As New List(Of String)
+                Dim ModelAddin As New SwAddin
+                Dim ModelDialog = OpenDialog(swApp, ModelAddin)
+                swApp.ActiveDoc = Model
+                Using AnswerMessages(Failures)
+                    ModelDialog.Btn_Exec.PerformClick()
+                End Using
+                Assert.Single(Failures)
+                Assert.Null(ModelAddin.frmObj1)
+                Assert.Empty(Model.Pictures)
             End Sub)
     End Sub
 
