@@ -29,24 +29,22 @@ Public Class SettingsDialogTests
                 Assert.Equal({"作成者=山田", "図番=DW-1001"}, Grid(Dialog))
 
                 ' The names are read for the model selected in the list, not for the first one.
-                Dim PickNames As Action(Of Form) = Sub(Form)
-                                                       Dim Settings = DirectCast(Form, Form_QRCodeSettings)
-                                                       Settings.ListB_QRPropNames.Items.Clear()
-                                                       Settings.ListB_QRPropNames.Items.AddRange({"品名", "長さ"})
-                                                       Settings.Btn_OK.PerformClick()
-                                                   End Sub
                 Dialog.RB_3D.PerformClick()
-                Dialog.ListB_3DModel.SelectedIndex = 1
-                Using Whenever("Form_QRCodeSettings", PickNames)
-                    Dialog.Btn_Settings.PerformClick()
-                End Using
-                Assert.Equal({"品名=フレーム", "長さ="}, Grid(Dialog))
-                Dialog.RB_Config.PerformClick()
-                Dialog.ListB_3DModel.SelectedIndex = 1
-                Using Whenever("Form_QRCodeSettings", PickNames)
-                    Dialog.Btn_Settings.PerformClick()
-                End Using
-                Assert.Equal({"品名=", "長さ=250"}, Grid(Dialog))
+                For Each c In {(Type:=Dialog.RB_CustumInfo, Expected:={"品名=フレーム", "長さ="}),
+                               (Type:=Dialog.RB_Config, Expected:={"品名=", "長さ=250"})}
+                    c.Type.PerformClick()
+                    Dialog.ListB_3DModel.SelectedIndex = 1
+                    Using Whenever("Form_QRCodeSettings",
+                                   Sub(Form)
+                                       Dim Settings = DirectCast(Form, Form_QRCodeSettings)
+                                       Settings.ListB_QRPropNames.Items.Clear()
+                                       Settings.ListB_QRPropNames.Items.AddRange({"品名", "長さ"})
+                                       Settings.Btn_OK.PerformClick()
+                                   End Sub)
+                        Dialog.Btn_Settings.PerformClick()
+                    End Using
+                    Assert.Equal(c.Expected, Grid(Dialog))
+                Next
                 Dialog.Close()
             End Sub)
     End Sub
