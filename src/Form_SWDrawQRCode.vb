@@ -81,12 +81,12 @@ Public Class Form_SWDrawQRCode
         Me.ModelSelectIndex = ModelSelectIndex
     End Sub
     ''ESCキーを押すとキャンセル　KeyDownイベント用注意
-    Private Sub Form_SWDrawQRCode_KeyDown1(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Form_SWDrawQRCode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Pressing Alt only removes the preview panel border.
         If e.KeyValue = Keys.Menu Then Panel2.BorderStyle = Windows.Forms.BorderStyle.None
     End Sub
     ''ESCキーを押すとキャンセル
-    Private Sub Form_SWDrawQRCode_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyUp
+    Private Sub Form_SWDrawQRCode_KeyUp(sender As Object, e As KeyEventArgs) Handles MyBase.KeyUp
         ' KeyPreview is set on the form, so Escape is seen even when a child control has focus.
         If e.KeyData = Keys.Escape Then
             e.Handled = True
@@ -94,7 +94,7 @@ Public Class Form_SWDrawQRCode
         End If
     End Sub
     ''フォームロード時
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub Form_SWDrawQRCode_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         ''関数で使用する変数
         Dim IsNotPropertySetting As Boolean
         ' Shadows the field. Me.ModelSelectIndex is a list index; this local is an index into
@@ -147,7 +147,7 @@ Public Class Form_SWDrawQRCode
                     If IO.File.Exists(XMLFilePath) Then
 
                         ''SettingData格納
-                        SettingData = XMLDeserialze(Of SettingDataClass)(XMLFilePath)
+                        SettingData = XMLDeserialize(Of SettingDataClass)(XMLFilePath)
                         '読込みに失敗した場合は、デフォルトの設定を使用
                         ''設定値が空の場合
                         If SettingData Is Nothing Then
@@ -1044,7 +1044,7 @@ Public Class Form_SWDrawQRCode
     ''' <summary>
     ''' Keeps the grid display-only, so no row stays selected.
     ''' </summary>
-    Private Sub DataGridView1_SectionChanged() Handles DataGridView1.SelectionChanged
+    Private Sub DataGridView1_SelectionChanged() Handles DataGridView1.SelectionChanged
         ''データグリッドビューの選択状態を表示しない
         DataGridView1.ClearSelection()
     End Sub
@@ -1054,7 +1054,7 @@ Public Class Form_SWDrawQRCode
     ''' ReadWrite sharing lets the file open while another process has it open for writing. A parse
     ''' failure returns Nothing, the default of T, while an open failure is thrown to the caller.
     ''' </summary>
-    Private Shared Function XMLDeserialze(Of T)(ByVal XMLFilePath As String) As T
+    Private Shared Function XMLDeserialize(Of T)(ByVal XMLFilePath As String) As T
         Dim Szr As New System.Xml.Serialization.XmlSerializer(GetType(T))
         Using Fs As New System.IO.FileStream(XMLFilePath, IO.FileMode.Open,
                                            IO.FileAccess.Read, IO.FileShare.ReadWrite)
