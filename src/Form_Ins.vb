@@ -52,11 +52,11 @@ Partial Public Class Form_Ins
         MaximizeBox = False
         MinimizeBox = False
         '全ての選択を解除する
-        Dim ss() As String
+        Dim versions() As String
         ' Only the major number before the first dot is kept; a revision string such as "30.1.0"
         ' gives 30.
-        ss = Split(swApp.RevisionNumber(), ".")
-        swVer = CInt(ss(0))
+        versions = Split(swApp.RevisionNumber(), ".")
+        swVer = CInt(versions(0))
 
         ' An open active document is required here, because its selection and first view are used
         ' without checks.

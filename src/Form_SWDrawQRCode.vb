@@ -287,10 +287,10 @@ Public Class Form_SWDrawQRCode
                         End If
 
                         Dim swModelDocExt As ModelDocExtension = swModel.Extension
-                        Dim Boxmodel As ModelView = swModel.GetFirstModelView
+                        Dim swModelView As ModelView = swModel.GetFirstModelView
 
                         ''マウスポインタ取得
-                        Dim ms As Mouse = Boxmodel.GetMouse
+                        Dim ms As Mouse = swModelView.GetMouse
                         swSheet = swDrawDoc.GetCurrentSheet
                         Dim properties() As Double = swSheet.GetProperties2
 
@@ -327,7 +327,7 @@ Public Class Form_SWDrawQRCode
 
             Dim ModelName As String
             Dim ConfigName As String
-            Dim OneComnd As String
+            Dim ItemText As String
             ' Configuration mode lists one "file(config)" entry per ModelNames index and needs
             ' ConfigNames of the same length.
             If PropertyType = 1 Then
@@ -335,8 +335,8 @@ Public Class Form_SWDrawQRCode
                     ModelName = ModelNames(i)
                     ConfigName = ConfigNames(i)
 
-                    OneComnd = System.IO.Path.GetFileName(ModelName) & "(" & ConfigName & ")"
-                    ListB_3DModel.Items.Add(OneComnd)
+                    ItemText = System.IO.Path.GetFileName(ModelName) & "(" & ConfigName & ")"
+                    ListB_3DModel.Items.Add(ItemText)
                 Next
             Else
                 ' Duplicates are removed by full path, while items show only the file name. Name
@@ -345,8 +345,8 @@ Public Class Form_SWDrawQRCode
                 For i As Integer = 0 To NewModelNames.Length - 1
                     ModelName = NewModelNames(i)
 
-                    OneComnd = System.IO.Path.GetFileName(ModelName)
-                    ListB_3DModel.Items.Add(OneComnd)
+                    ItemText = System.IO.Path.GetFileName(ModelName)
+                    ListB_3DModel.Items.Add(ItemText)
                 Next
             End If
 
@@ -505,7 +505,7 @@ Public Class Form_SWDrawQRCode
         Dim swModel As ModelDoc2 = Nothing
         Dim swModelDocExt As ModelDocExtension = Nothing
         Dim swSheet As Sheet
-        Dim PageSize As Double()
+        Dim SheetProperties As Double()
         Dim d_qrScale As Double
         Dim Separater As Integer
 
@@ -562,9 +562,8 @@ Public Class Form_SWDrawQRCode
                 saveData.PropertyType = 1
             End If
 
-            ''分解能
-            Dim _Kaizoudo As Decimal = Me.NumericUpDown1.Value
-            Dim Kaizoudo As Double = Convert.ToDouble(_Kaizoudo)
+            ''QRコードのサイズ(mm)
+            Dim CodeSize As Double = Convert.ToDouble(Me.NumericUpDown1.Value)
 
 
             ''プロパティ参照先
@@ -574,8 +573,8 @@ Public Class Form_SWDrawQRCode
                 saveData.PropertySource = 1
             End If
 
-            ' The same value is saved as CodeSize and passed to Form_Ins as Kaizoudo.
-            saveData.CodeSize = Convert.ToDouble(_Kaizoudo)
+            ' The same value is saved as CodeSize and passed to Form_Ins.
+            saveData.CodeSize = CodeSize
             Try
                 If System.IO.File.Exists(XMLFilePath) Then SetACL(XMLFilePath)
                 ' Settings are written before the empty-value checks, so they are kept even when
@@ -613,11 +612,11 @@ Public Class Form_SWDrawQRCode
             swModel = swApp.ActiveDoc
             swDrawDoc = swModel
             swSheet = swDrawDoc.GetCurrentSheet
-            PageSize = swSheet.GetProperties2
+            SheetProperties = swSheet.GetProperties2
 
             ' Elements 2 and 3 of GetProperties2 are the sheet scale numerator and denominator, so
             ' a 1:2 sheet gives 0.5. A zero denominator gives Infinity, not an exception.
-            d_qrScale = PageSize(2) / PageSize(3)
+            d_qrScale = SheetProperties(2) / SheetProperties(3)
 
 
             ''QRコードがセットされていない場合　または設定が空
@@ -662,7 +661,7 @@ Public Class Form_SWDrawQRCode
             ModelSelectIndex = ListB_3DModel.SelectedIndex
             If ModelSelectIndex < 0 Then ModelSelectIndex = 0
             ''次のフォームへ
-            Dim sub_SWDrawQRCode As New Form_Ins(swApp, strTextQR, tempFile, Kaizoudo, d_qrScale, Me.swAddinObj, saveData.Separater, ModelSelectIndex)
+            Dim sub_SWDrawQRCode As New Form_Ins(swApp, strTextQR, tempFile, CodeSize, d_qrScale, Me.swAddinObj, saveData.Separater, ModelSelectIndex)
             sub_SWDrawQRCode.TopMost = True
 
             'Form_Insオブジェクトにパスを伝える
@@ -781,9 +780,9 @@ Public Class Form_SWDrawQRCode
         Dim ModelSelectIndex As Integer
         Dim SelectedModelName As String
         Dim IsNotPropertySetting As Boolean
-        Dim DrawModelNames() As String
+        Dim PropNames() As String
         Dim PropVals() As PropNameValClass
-        Dim NewStrs() As String = Nothing
+        Dim PropValues() As String = Nothing
 
 
         IsNotPropertySetting = False
@@ -806,9 +805,9 @@ Public Class Form_SWDrawQRCode
         Else
             ' The list shows file names only, so the first ModelNames entry with that name is
             ' used. No match leaves ModelSelectIndex at 0.
-            Dim FullPath As String = ListB_3DModel.SelectedItem
+            Dim FileName As String = ListB_3DModel.SelectedItem
             For i As Integer = 0 To ModelNames.Length - 1
-                If FullPath = System.IO.Path.GetFileName(ModelNames(i)) Then
+                If FileName = System.IO.Path.GetFileName(ModelNames(i)) Then
                     SelectedModelName = ModelNames(i)
                     ModelSelectIndex = i
                     Exit For
@@ -821,7 +820,7 @@ Public Class Form_SWDrawQRCode
 
 
         ''プロパティ値取得
-        DrawModelNames = GetPropNames(swModel, ConfigName, NewStrs)
+        PropNames = GetPropNames(swModel, ConfigName, PropValues)
 
         ' With no property names configured, the grid keeps its previous rows.
         If Not PropNameSetting.PropNames Is Nothing Then
