@@ -126,10 +126,10 @@ Public Class Form_SWDrawQRCode
             Dim swDrawDoc As DrawingDoc = swModel
             Dim swSheet As Sheet = swDrawDoc.GetCurrentSheet
             If Not swSheet.IsLoaded Then
-                MessageBox.Show("クイックビューモードでは実行できません。", "図面QRコード作成")
+                MessageBox.Show("クイックビューモードでは実行できません。", ToolTitle)
                 Me.Close()
             ElseIf swDrawDoc.IsDetailingMode Then
-                MessageBox.Show("ディテイリングモードでは実行できません。", "図面QRコード作成")
+                MessageBox.Show("ディテイリングモードでは実行できません。", ToolTitle)
                 Me.Close()
 
             Else
@@ -140,7 +140,7 @@ Public Class Form_SWDrawQRCode
                 ''プロパティ名に関するXML設定ファイルの読み込み
                 PropNameSetting = QRCodeSettings(PropSettingPath, IsGetPropErr)
                 If IsGetPropErr Then
-                    MessageBox.Show(PropSettingPath & "の読み込みに失敗しました。", "図面QRコード作成")
+                    MessageBox.Show(PropSettingPath & "の読み込みに失敗しました。", ToolTitle)
                     Me.Close()
                 Else
 
@@ -399,7 +399,7 @@ Public Class Form_SWDrawQRCode
     Private Sub Btn_Settings_Click(sender As Object, e As EventArgs) Handles Btn_Settings.Click
         ''プロパティ名設定ボタンをクリックすると実行
         ''フォームの表示
-        Const MsgHead As String = "図面QRコード作成"
+        Const MsgHead As String = ToolTitle
         Dim PropVals() As PropNameValClass
         ''アクティブドキュメントを取得
         Dim swModel As ModelDoc2
@@ -488,18 +488,11 @@ Public Class Form_SWDrawQRCode
     ''QR挿入ボタンでQRコード作成
     Private Sub Btn_Exec_Click(sender As Object, e As EventArgs) Handles Btn_Exec.Click
 
-        Const MsgHead As String = "図面QRコード作成"
-
-        Dim BoderNo As Integer = 1
-
-        Dim PropNames() As String = Nothing
-        Dim PropTypes() As String = Nothing 'これはStringでOK
+        Const MsgHead As String = ToolTitle
 
         ''QRコード表示文字列
         Dim strTextQR As String = ""
-        Dim strTextQRHide As String = ""
         Dim QRCodeSize As Integer = 1 'これはIntでOK
-        Dim QRCodeText As String = ""
         Dim swApp As SldWorks
         Dim swDrawDoc As DrawingDoc
         Dim swModel As ModelDoc2 = Nothing
@@ -625,8 +618,8 @@ Public Class Form_SWDrawQRCode
                 ' for three rows and comma, so the user may still confirm it. A single empty row
                 ' gives an empty text and is refused.
                 If DataGridView1.Rows.Count > 1 Then
-                    Dim result As MsgBoxResult = CType(MessageBox.Show("プロパティ値が全て空です。QRコードを作成しますか?", MsgHead, MessageBoxButtons.YesNo), Microsoft.VisualBasic.MsgBoxResult)
-                    If result = MsgBoxResult.No Then
+                    Dim result As DialogResult = MessageBox.Show("プロパティ値が全て空です。QRコードを作成しますか?", MsgHead, MessageBoxButtons.YesNo)
+                    If result = DialogResult.No Then
                         Exit Sub
 
                     Else
@@ -750,7 +743,7 @@ Public Class Form_SWDrawQRCode
                     Static Reporting As Boolean
                     If Reporting Then Exit Sub
                     Reporting = True
-                    MessageBox.Show("設定プロパティ名が1つでその値が空のため、QRコードは表示できません。", "図面QRコード作成")
+                    MessageBox.Show("設定プロパティ名が1つでその値が空のため、QRコードは表示できません。", ToolTitle)
                     Panel2.Update()
                     Reporting = False
                     Exit Sub
@@ -862,7 +855,7 @@ Public Class Form_SWDrawQRCode
             ''プロパティ名設定の読込
             PropNameSetting = QRCodeSettings(PropSettingPath, IsGetPropErr)
             If IsGetPropErr Then
-                MessageBox.Show(PropSettingPath & "の読み込みに失敗しました。", "図面QRコード作成")
+                MessageBox.Show(PropSettingPath & "の読み込みに失敗しました。", ToolTitle)
                 Me.Close()
             End If
             Dim _setInit As SettingDataClass = New SettingDataClass
@@ -956,7 +949,7 @@ Public Class Form_SWDrawQRCode
                 ''プロパティ名設定の読込
                 PropNameSetting = QRCodeSettings(PropSettingPath, IsGetPropErr)
                 If IsGetPropErr Then
-                    MessageBox.Show(PropSettingPath & "の読み込みに失敗しました。", "図面QRコード作成")
+                    MessageBox.Show(PropSettingPath & "の読み込みに失敗しました。", ToolTitle)
                     Me.Close()
                 End If
                 SettingData = New SettingDataClass

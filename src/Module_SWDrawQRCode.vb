@@ -268,10 +268,7 @@ Module Module_SWDrawQRCode
                             ByVal ModelIdx As Integer, _
                             ByRef IsDetachDraw As Boolean) As PropNameValClass()
 
-        Dim PropNames() As String = Nothing
-        Dim PropVals() As String = Nothing
         Dim swModelExt As ModelDocExtension = Nothing
-        Dim ValueOut As String = ""
         Dim GetValResult As Integer
         Dim PropNameVal As PropNameValClass
         Dim ValOut As String = ""
@@ -343,7 +340,6 @@ Module Module_SWDrawQRCode
                 PropNameVal.Value = ValOut
                 ReDim Preserve PropNamesVals(i)
                 PropNamesVals(i) = PropNameVal
-                PropNameVal = Nothing
             Next i
         End If
 
@@ -381,11 +377,8 @@ Module Module_SWDrawQRCode
 
         Dim rule As System.Security.AccessControl.FileSystemAccessRule
 
-        '操作したいファイルのパス
-        Dim targetFile As String = FilePath
-
         'FileInfoオブジェクトを作成
-        File1 = New System.IO.FileInfo(targetFile)
+        File1 = New System.IO.FileInfo(FilePath)
 
         'ACLを取得　ACLの無いプラットフォームではそのまま
         Try
