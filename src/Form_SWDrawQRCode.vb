@@ -80,7 +80,7 @@ Public Class Form_SWDrawQRCode
         Me.swAddinObj = swAddinObj
         Me.ModelSelectIndex = ModelSelectIndex
     End Sub
-    ''ESCキーを押すとキャンセル　KeyDownイベント用注意
+    ''Altキーでプレビューの枠を消す
     Private Sub Form_SWDrawQRCode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Pressing Alt only removes the preview panel border.
         If e.KeyValue = Keys.Menu Then Panel2.BorderStyle = Windows.Forms.BorderStyle.None

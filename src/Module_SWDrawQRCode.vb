@@ -195,7 +195,7 @@ Module Module_SWDrawQRCode
         Dim Setting As New PropNameSettingClass
         Dim PropNames() As String = Nothing
         Dim s_num As Integer = -1
-        Dim objCsv As IO.StreamReader
+        Dim objReader As IO.StreamReader
         Dim lineStr As String
         Dim lines() As String
         Dim key As String
@@ -206,7 +206,7 @@ Module Module_SWDrawQRCode
         If IO.File.Exists(ReadFilePath) = True Then
 
             Try
-                objCsv = New IO.StreamReader(ReadFilePath, System.Text.Encoding.UTF8)
+                objReader = New IO.StreamReader(ReadFilePath, System.Text.Encoding.UTF8)
             Catch ex
                 QRCodeSettings = Nothing
                 ErrFlag = True
@@ -218,7 +218,7 @@ Module Module_SWDrawQRCode
             Try
                 Do While lineStr IsNot Nothing
 
-                    lineStr = objCsv.ReadLine()
+                    lineStr = objReader.ReadLine()
                     If lineStr Is Nothing = True Then
                         Exit Do
                     End If
@@ -240,7 +240,7 @@ Module Module_SWDrawQRCode
 
                 Loop
             Finally
-                objCsv.Close()
+                objReader.Close()
             End Try
 
             Setting.PropNames = PropNames

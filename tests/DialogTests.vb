@@ -1,4 +1,4 @@
-''' <summary>The QR dialog's jobs on a drawing, from the command's start behind the licence.</summary>
+''' <summary>The QR dialog on a drawing, opened by the command behind the licence check.</summary>
 Public Class DialogTests
 
     <Fact>
